@@ -4,6 +4,9 @@ Friend Class DarkTreeView
     Private NodeState As TreeNodeStates
     Private BackgroundColor As Color = Color.FromArgb(45, 47, 49)
     Private LinesColor As Color = Color.FromArgb(25, 27, 29)
+    Private NearSF As New StringFormat With {.Alignment = StringAlignment.Near, .LineAlignment = StringAlignment.Near}
+    Private bmp As Bitmap
+    Private g As Graphics
 
     Sub New()
 
@@ -28,9 +31,8 @@ Friend Class DarkTreeView
 
             Dim rect = New Rectangle(e.Bounds.Location.X, e.Bounds.Location.Y, e.Bounds.Width, e.Bounds.Height)
 
-            ' Matches only an exact state value, so a combined state such as Selected Or Focused
-            ' falls through every case and gets no fill or text here.
-            Select Case e.State
+            NodeState = If(e.State.HasFlag(TreeNodeStates.Selected), TreeNodeStates.Selected, If(e.State.HasFlag(TreeNodeStates.Checked), TreeNodeStates.Checked, TreeNodeStates.Default))
+            Select Case NodeState
                 Case TreeNodeStates.Selected
                     e.Graphics.FillRectangle(Brushes.Green, rect)
                     e.Graphics.DrawString(e.Node.Text, New Font("Segoe UI", 8), Brushes.Black, New Rectangle(New Point((rect.X + 2), (rect.Y + 2)), New Size(rect.Width, rect.Height)), NearSF)
@@ -54,7 +56,7 @@ Friend Class DarkTreeView
 
     End Sub
 
-    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+    Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
 
         ' The bitmap matches the control size, and a zero Width or Height makes the Bitmap
         ' constructor throw.
@@ -74,9 +76,7 @@ Friend Class DarkTreeView
 
         End With
 
-        ' Paint handlers run after the bitmap is drawn but before it is copied, so the full-size
-        ' image covers anything they draw on e.Graphics.
-        MyBase.OnPaint(e)
+        MyBase.OnPaintBackground(e)
         g.Dispose()
         e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         e.Graphics.DrawImageUnscaled(bmp, 0, 0)
