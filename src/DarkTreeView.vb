@@ -60,6 +60,7 @@ Friend Class DarkTreeView
 
         ' The bitmap matches the control size, and a zero Width or Height makes the Bitmap
         ' constructor throw.
+        If Width = 0 OrElse Height = 0 Then Exit Sub
         bmp = New Bitmap(Width, Height)
         g = Graphics.FromImage(bmp)
 
